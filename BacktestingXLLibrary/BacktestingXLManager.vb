@@ -6,10 +6,7 @@ Imports Microsoft.Office.Interop.Excel
 
 <Assembly: NeutralResourcesLanguage("en", UltimateResourceFallbackLocation.Satellite)>
 
-''' <summary>
-''' The commands behind the ribbon's buttons. Every text that they show is looked up in the culture
-''' that the manager was created with.
-''' </summary>
+''' <summary>The commands behind the ribbon; their texts are in the culture that the manager is given.</summary>
 Public Class BacktestingXLManager
 
     Private Shared ReadOnly Strings As New ResourceManager("BacktestingXLLibrary.Strings", GetType(BacktestingXLManager).Assembly)
@@ -30,7 +27,7 @@ Public Class BacktestingXLManager
         MsgBox(message, style, GroupNameProduct)
     End Sub
 
-    ''' <summary>A dialog of the named fields and their texts; Nothing when it is cancelled.</summary>
+    ''' <summary>A dialog of the named fields and their texts; Nothing when cancelled.</summary>
     Private Function Ask(ByVal title As String, ByVal ParamArray fields() As Object) As String()
         Dim texts(fields.Length - 1) As String
         For i As Integer = 0 To fields.Length - 1 Step 2
@@ -42,10 +39,7 @@ Public Class BacktestingXLManager
         End Using
     End Function
 
-    ''' <summary>
-    ''' The active sheet, with the last row whose column A is filled from row 2 down; Nothing, after
-    ''' a message, when no workbook is open or there is no data row.
-    ''' </summary>
+    ''' <summary>The active sheet and the last row whose column A is filled; Nothing, after a message, when there is none.</summary>
     Private Function DataSheet(ByRef last As Integer) As Worksheet
         Dim sheet As Worksheet = MyExcel.ActiveSheet
         If sheet Is Nothing Then
@@ -63,7 +57,6 @@ Public Class BacktestingXLManager
         Return sheet
     End Function
 
-    ''' <summary>Edits the signal formula of C2 and writes it to every data row of column C.</summary>
     Public Sub RunStrategyEditor()
         Dim last As Integer
         Dim sheet As Worksheet = DataSheet(last)
@@ -77,10 +70,7 @@ Public Class BacktestingXLManager
         sheet.Range("C2:C" & last).Formula = answer(0)
     End Sub
 
-    ''' <summary>
-    ''' Trades the signals of column C (1 long, -1 short, 0 flat) at the prices of column B with the
-    ''' whole equity, and writes the summary and the trades to a new workbook.
-    ''' </summary>
+    ''' <summary>Trades the signals of column C at the prices of column B with the whole equity.</summary>
     Public Sub RunDetailedReport()
         Dim last As Integer
         Dim sheet As Worksheet = DataSheet(last)
@@ -93,13 +83,12 @@ Public Class BacktestingXLManager
         Dim entryDate As Object = Nothing
         Dim position As Integer = 0
         Dim trades As New List(Of Object())
-        For row As Integer = 2 To last + 1
-            ' One row past the data closes the last trade at the last price.
-            Dim signal As Integer = If(row > last, 0, Math.Sign(Val(CStr(sheet.Cells(row, 3).Value))))
-            Dim priceRow As Integer = Math.Min(row, last)
+        For row As Integer = 2 To last
+            ' The last row closes the last trade at its price and opens none.
+            Dim signal As Integer = If(row = last, 0, Math.Sign(Val(CStr(sheet.Cells(row, 3).Value))))
             If signal = position Then Continue For
-            Dim price As Double = CDbl(sheet.Cells(priceRow, 2).Value)
-            Dim day As Object = sheet.Cells(priceRow, 1).Value
+            Dim price As Double = CDbl(sheet.Cells(row, 2).Value)
+            Dim day As Object = sheet.Cells(row, 1).Value
             If position <> 0 Then
                 Dim profit As Double = units * (price - entryPrice) * position - commission
                 equity += profit
@@ -130,7 +119,6 @@ Public Class BacktestingXLManager
         Next
     End Sub
 
-    ''' <summary>Edits the initial capital and the commission per trade that the report uses.</summary>
     Public Sub RunSettings()
         Dim answer() As String = Ask("SettingsTitle", "InitialCapital", My.Settings.InitialCapital, "Commission", My.Settings.Commission)
         If answer Is Nothing Then Return
@@ -144,7 +132,6 @@ Public Class BacktestingXLManager
         My.Settings.Save()
     End Sub
 
-    ''' <summary>Sends the product, group, name and key to the licence server and shows its answer.</summary>
     Public Sub RunRegistration()
         Dim answer() As String = Ask("RegistrationTitle", "Name", "", "Key", "")
         If answer Is Nothing Then Return
@@ -162,10 +149,7 @@ Public Class BacktestingXLManager
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Asks the update server for the newest version of the product and tells when it is newer than
-    ''' this one; with showMessage also when it is not, or when the server cannot be reached.
-    ''' </summary>
+    ''' <summary>Tells when the server has a newer version; with showMessage also when not, or unreachable.</summary>
     Public Sub RunAutoupdate(ByVal showMessage As Boolean)
         Dim newest As Version
         Try

@@ -13,8 +13,7 @@ Public Module Host
         AppDomain.CreateDomain("AddIn", Nothing, AppDomain.CurrentDomain.SetupInformation).DoCallBack(AddressOf Run)
     End Sub
 
-    ''' <summary>Creates the add-in on that Excel as Excel does and returns its ribbon, loaded. The
-    ''' working directory is the filesystem root, where the add-in's paths start.</summary>
+    ''' <summary>Creates the add-in on that Excel and returns its ribbon, loaded, with the working directory at the root.</summary>
     Public Function Join(excel As Application) As RibbonBase
         Environment.CurrentDirectory = "/"
         Dim addIn As New ThisAddIn(New ApplicationFactory, excel)
@@ -49,7 +48,7 @@ Public Module Host
 
     Private Sub Show(sheet As Worksheet)
         If sheet Is Nothing OrElse sheet.Sheet.RangeUsed() Is Nothing Then Return
-        Console.WriteLine(sheet.Name)
+        Console.WriteLine(sheet.Sheet.Name)
         For Each row In sheet.Sheet.RangeUsed().Rows()
             Console.WriteLine(String.Join(vbTab, row.Cells().Select(Function(c) c.Value)))
         Next

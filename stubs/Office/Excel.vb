@@ -34,18 +34,11 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Worksheet
-        ''' <summary>The ClosedXML sheet behind this one, for the host to print.</summary>
         Public ReadOnly Sheet As IXLWorksheet
 
         Friend Sub New(sheet As IXLWorksheet)
             Me.Sheet = sheet
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return Sheet.Name
-            End Get
-        End Property
 
         Public ReadOnly Property Cells(row As Integer, column As Integer) As Range
             Get
@@ -67,7 +60,6 @@ Namespace Microsoft.Office.Interop.Excel
             Me.Cells = cells
         End Sub
 
-        ''' <summary>The first cell's value, formulas evaluated; Nothing when it is empty.</summary>
         Public Property Value As Object
             Get
                 Dim first = Cells.FirstCell()
@@ -78,8 +70,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        ''' <summary>The first cell's formula with "=", else its value as text. A formula set on
-        ''' several cells is written as the first cell's, its relative references moved row by row.</summary>
+        ''' <summary>A formula set on several cells moves its relative references row by row.</summary>
         Public Property Formula As String
             Get
                 Dim first = Cells.FirstCell()

@@ -22,7 +22,6 @@ Namespace Microsoft.Office.Tools.Ribbon
         Inherits EventArgs
     End Class
 
-    ''' <summary>Every control of the stand-in: a tab, group, menu, button, dropdown or dropdown item.</summary>
     Public Class RibbonControl
         Inherits Component
         Public Property Name As String
@@ -37,25 +36,14 @@ Namespace Microsoft.Office.Tools.Ribbon
 
         Public Sub SuspendLayout()
         End Sub
-
         Public Sub ResumeLayout(performLayout As Boolean)
         End Sub
-
         Public Sub PerformLayout()
         End Sub
 
         Public Sub PerformClick()
             RaiseEvent Click(Me, New RibbonControlEventArgs)
         End Sub
-
-        Friend Iterator Function All() As IEnumerable(Of RibbonControl)
-            Yield Me
-            For Each item In Items
-                For Each control In item.All()
-                    Yield control
-                Next
-            Next
-        End Function
     End Class
 
     Public Class RibbonTab
@@ -90,7 +78,6 @@ Namespace Microsoft.Office.Tools.Ribbon
             End Get
         End Property
 
-        ''' <summary>What a person's choice does: selects the item and raises SelectionChanged.</summary>
         Public Sub PerformSelect(index As Integer)
             SelectedItemIndex = index
             RaiseEvent SelectionChanged(Me, New RibbonControlEventArgs)
@@ -101,23 +88,18 @@ Namespace Microsoft.Office.Tools.Ribbon
         Public Function CreateRibbonTab() As RibbonTab
             Return New RibbonTab
         End Function
-
         Public Function CreateRibbonGroup() As RibbonGroup
             Return New RibbonGroup
         End Function
-
         Public Function CreateRibbonButton() As RibbonButton
             Return New RibbonButton
         End Function
-
         Public Function CreateRibbonMenu() As RibbonMenu
             Return New RibbonMenu
         End Function
-
         Public Function CreateRibbonDropDown() As RibbonDropDown
             Return New RibbonDropDown
         End Function
-
         Public Function CreateRibbonDropDownItem() As RibbonDropDownItem
             Return New RibbonDropDownItem
         End Function
@@ -138,9 +120,8 @@ Namespace Microsoft.Office.Tools.Ribbon
             RaiseEvent Load(Me, New RibbonUIEventArgs)
         End Sub
 
-        ''' <summary>The control of that name anywhere on the ribbon, as the host finds it.</summary>
         Public Function Control(name As String) As RibbonControl
-            Return All().First(Function(c) c.Name = name)
+            Return CType(Me.GetType().GetProperty(name, System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).GetValue(Me), RibbonControl)
         End Function
     End Class
 
