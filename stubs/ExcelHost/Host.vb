@@ -47,9 +47,10 @@ Public Module Host
     End Sub
 
     Private Sub Show(sheet As Worksheet)
-        If sheet Is Nothing OrElse sheet.Sheet.RangeUsed() Is Nothing Then Return
+        Dim used = sheet?.Sheet.RangeUsed()
+        If used Is Nothing Then Return
         Console.WriteLine(sheet.Sheet.Name)
-        For Each row In sheet.Sheet.RangeUsed().Rows()
+        For Each row In used.Rows()
             Console.WriteLine(String.Join(vbTab, row.Cells().Select(Function(c) c.Value)))
         Next
     End Sub
