@@ -48,6 +48,7 @@ Public Class BacktestingXLPackageRibbon
         With About
             .AssemblyInfoProgect = My.Application.Info
             .ShowDialog()
+            .Dispose()
         End With
         About = Nothing
     End Sub
